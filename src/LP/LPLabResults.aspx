@@ -1,4 +1,4 @@
-<%@ Page Title="" Language="VB" MasterPageFile="~/LP/LabPortal.master" AutoEventWireup="false" CodeFile="LPLabResults.aspx.vb" Inherits="LP_LPLabResults" %>
+<%@ Page Title="" Language="VB" MasterPageFile="~/LP/LabPortal.master" AutoEventWireup="false" CodeBehind="LPLabResults.aspx.vb" Inherits="LP_LPLabResults" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="head" runat="Server">
 </asp:Content>
 

@@ -61,4 +61,24 @@ Public Class SiteTests
         Assert.EndsWith("/LP/LPLogin.aspx", res.RequestMessage.RequestUri.AbsolutePath)
     End Function
 
+    <Fact>
+    Public Async Function LabUserGetsTheChosenHospitalsResultsOfTheRange() As Task
+        Dim client As HttpClient = (Await SignIn("LABUSER", "lab123")).Client
+        Assert.Equal("B2002,B2001", Bills(Await GetLabresults(client, Yesterday, Today, "H002")))
+        Assert.Equal("B1003,B1001,B1002", Bills(Await GetLabresults(client, Date.Today.AddDays(-5).ToString("dd/MM/yyyy"), Today, "H001")))
+        Assert.Equal("", Bills(Await GetLabresults(client, "01/01/2020", "02/01/2020", "H001")))
+    End Function
+
+    <Fact>
+    Public Async Function HospitalUserGetsItsOwnHospitalsResultsWhateverItSends() As Task
+        Dim client As HttpClient = (Await SignIn("CITYUSER", "city123")).Client
+        Assert.Equal("B1001,B1002", Bills(Await GetLabresults(client, Yesterday, Today, "H002")))
+    End Function
+
+    <Fact>
+    Public Async Function AnErrorAnswersAMessage() As Task
+        Dim client As HttpClient = (Await SignIn("LABUSER", "lab123")).Client
+        Assert.Equal("error", (Await GetLabresults(client, "not a date", Today, "H001")).GetProperty("message").GetString())
+    End Function
+
 End Class

@@ -1,5 +1,6 @@
 <%@ Page Title="" Language="VB" MasterPageFile="~/LP/LabPortal.master" AutoEventWireup="false" CodeBehind="LPLabResults.aspx.vb" Inherits="LP_LPLabResults" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="head" runat="Server">
+    <script src="LPLabResults.js"></script>
 </asp:Content>
 
 <asp:Content ID="Content2" ContentPlaceHolderID="ContentPlaceHolder1" runat="Server">
@@ -69,6 +70,10 @@
 
 
     </asp:UpdatePanel>
+    <table id="tblResults" style="position: absolute; top: 110px; left: 10px; font-size: 12px;">
+        <thead><tr><th>Bill No</th><th>Patient</th><th>Test</th><th>Date</th><th>Type</th><th>Status</th><th></th></tr></thead>
+        <tbody></tbody>
+    </table>
     
     
                 

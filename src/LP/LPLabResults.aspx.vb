@@ -83,6 +83,7 @@ Partial Public Class LP_LPLabResults
             Dim returnMessage As LPReturnMessage = New LPReturnMessage
             returnMessage.message = "error"
             returnres = serializer.Serialize((returnMessage))
+            getLabresults = returnres
         End Try
 
     End Function

@@ -1,6 +1,7 @@
 #!/bin/bash
 # Starts PostgreSQL (loading db/ into a new database), builds the site and serves it on 127.0.0.1:8080
-# through fastcgi-mono-server4 behind nginx. `bash start.sh stop` stops the site and PostgreSQL.
+# through fastcgi-mono-server4 behind nginx. `bash start.sh reset` loads db/ anew first (the sample's dates are
+# relative to the day it is loaded); `bash start.sh stop` stops the site and PostgreSQL.
 set -e
 cd "$(dirname "$0")"
 export PATH="$PWD/stubs:$PATH" MONO_IOMAP=all
@@ -12,8 +13,8 @@ if [ "$1" = stop ]; then
   exit 0
 fi
 pg_ctlcluster "$PG" main start 2>/dev/null || true
-if [ -z "$(runuser -u postgres -- psql -tAc "SELECT 1 FROM pg_database WHERE datname = 'labportal'")" ]; then
-  runuser -u postgres -- psql -q -c "CREATE USER labportal PASSWORD 'labportal'" -c "CREATE DATABASE labportal OWNER labportal"
+if [ "$1" = reset ] || [ -z "$(runuser -u postgres -- psql -tAc "SELECT 1 FROM pg_database WHERE datname = 'labportal'")" ]; then
+  runuser -u postgres -- psql -q -c "DROP DATABASE IF EXISTS labportal WITH (FORCE)" -c "DROP ROLE IF EXISTS labportal" -c "CREATE USER labportal PASSWORD 'labportal'" -c "CREATE DATABASE labportal OWNER labportal"
   PGPASSWORD=labportal psql -h 127.0.0.1 -U labportal -d labportal -q -v ON_ERROR_STOP=1 -f db/schema.sql -f db/sample.sql
 fi
 (cd src && npm install --no-audit --no-fund --silent && dotnet build App.vbproj -nologo -v q)

@@ -81,4 +81,29 @@ Public Class SiteTests
         Assert.Equal("error", (Await GetLabresults(client, "not a date", Today, "H001")).GetProperty("message").GetString())
     End Function
 
+    ''' <summary>Prints a result of City Hospital as its row's Print does, through the page's postback of btnHdnPrint;
+    ''' then checks the preview, which opens only once the print is recorded, and the row's printed flag.</summary>
+    Private Shared Async Function AssertPrints(ByVal bmcSlno As String, ByVal pdCode As String, ByVal bill As String, ByVal checker As String, ByVal preview As String) As Task
+        Dim signedIn = Await SignIn("LABUSER", "lab123")
+        Dim p As String = "ctl00$ContentPlaceHolder1$"
+        Dim fields As New Dictionary(Of String, String) From {{p & "txtFdate", Yesterday}, {p & "txtTdate", Today}, {p & "ddlHospital", "H001"},
+            {p & "hidbmcslno", bmcSlno}, {p & "hidpdcode", pdCode}, {p & "btnHdnPrint", ""}}
+        Assert.Contains("PrintPreview('../" & preview & "?", Await PostBack(signedIn.Client, Site & "LPLabResults.aspx", signedIn.Html, fields))
+        Dim html As String = Await signedIn.Client.GetStringAsync(Site & "../" & preview)
+        Assert.Contains(">" & bill & "<", html)
+        Assert.Contains(checker, html)
+        Dim row = (Await GetLabresults(signedIn.Client, Yesterday, Today, "H001")).EnumerateArray().Single(Function(r) r.GetProperty("Billno").GetString() = bill)
+        Assert.Equal("Y", row.GetProperty("PRINT_STAT").GetString())
+    End Function
+
+    <Fact>
+    Public Async Function PrintingALabResultRecordsItAndOpensItsPreview() As Task
+        Await AssertPrints("1001", "P010", "B1001", "TECH1", "LabResult/ResultPrintPreview.aspx")
+    End Function
+
+    <Fact>
+    Public Async Function PrintingARadiologyResultRecordsItAndOpensItsPreview() As Task
+        Await AssertPrints("1002", "R020", "B1002", "RAD1", "Radiology/RadiologyResultPrintPreview.aspx")
+    End Function
+
 End Class

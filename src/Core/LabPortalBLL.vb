@@ -48,7 +48,7 @@ Namespace Cylaza.Mediware.CAS.Core
 
         Friend Function GetTable(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
             Dim dt As New DataTable
-            Using con As New NpgsqlConnection(ConfigurationManager.ConnectionStrings("LabPortal").ConnectionString)
+            Using con As NpgsqlConnection = Connect()
                 Call New NpgsqlDataAdapter(MakeCommand(con, sql, values)).Fill(dt)
             End Using
             Return dt
@@ -57,13 +57,17 @@ Namespace Cylaza.Mediware.CAS.Core
         ''' <summary>Runs the statement once for each set of values; returns the rows changed.</summary>
         Friend Function Execute(ByVal sql As String, ByVal valueSets As IEnumerable(Of Object())) As Integer
             Dim changed As Integer = 0
-            Using con As New NpgsqlConnection(ConfigurationManager.ConnectionStrings("LabPortal").ConnectionString)
+            Using con As NpgsqlConnection = Connect()
                 con.Open()
                 For Each values As Object() In valueSets
                     changed += MakeCommand(con, sql, values).ExecuteNonQuery()
                 Next
             End Using
             Return changed
+        End Function
+
+        Private Function Connect() As NpgsqlConnection
+            Return New NpgsqlConnection(ConfigurationManager.ConnectionStrings("LabPortal").ConnectionString)
         End Function
 
         Private Function MakeCommand(ByVal con As NpgsqlConnection, ByVal sql As String, ByVal values() As Object) As NpgsqlCommand

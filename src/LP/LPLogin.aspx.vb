@@ -1,6 +1,5 @@
 Imports Cylaza.Mediware.CAS.Core
 Imports Cylaza.Mediware.CAS.Domain
-Imports System.Web.UI.WebControls
 
 ''' <summary>Signs a portal user in against LP_USER and opens the results page.</summary>
 Partial Public Class LP_LPLogin

@@ -1,5 +1,3 @@
-Imports System.Web.UI.WebControls
-
 ''' <summary>The print preview of the lab and of the radiology results: the rows of Session("PrintData") and the checking user.</summary>
 Partial Public Class ResultPrintPreview
     Inherits System.Web.UI.Page

@@ -66,7 +66,7 @@ Public Class SiteTests
         Dim client As HttpClient = (Await SignIn("LABUSER", "lab123")).Client
         Assert.Equal("B2002,B2001", Bills(Await GetLabresults(client, Yesterday, Today, "H002")))
         Assert.Equal("B1003,B1001,B1002", Bills(Await GetLabresults(client, Date.Today.AddDays(-5).ToString("dd/MM/yyyy"), Today, "H001")))
-        Assert.Equal("", Bills(Await GetLabresults(client, "01/01/2020", "02/01/2020", "H001")))
+        Assert.Equal("No Data Avalible", (Await GetLabresults(client, "01/01/2020", "02/01/2020", "H001")).GetProperty("message").GetString())
     End Function
 
     <Fact>

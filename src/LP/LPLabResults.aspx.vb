@@ -68,7 +68,7 @@ Partial Public Class LP_LPLabResults
                 LpReturndata = objBllLp.getLPLabResults(CStr(HttpContext.Current.Session("LPRHCode")), tillDate, toDateValue, "", "")
             End If
 
-            If Not IsDBNull(LpReturndata) Then
+            If Not IsNothing(LpReturndata) AndAlso LpReturndata.Count > 0 Then
 
                 returnres = serializer.Serialize((LpReturndata))
             Else

@@ -42,20 +42,13 @@ Partial Public Class LP_LPLabResults
     <System.Web.Services.WebMethod()> _
     Public Shared Function getLabresults(ByVal fromDate As String, ByVal todate As String, ByVal Hospital As String) As String
         Dim objBllLp As LabPortalBLL = New LabPortalBLL
-        Dim lab As DataTable = New DataTable
         Dim LpReturndata As List(Of LpLabResultData)
-        Dim msg As String = ""
         Dim tillDate As Date
-        Dim reqparam As Integer = 0
-        Dim errmsg As String = ""
-        Dim objgenfunc As New GenFunction
         Dim returnres As String = ""
         Dim serializer As System.Web.Script.Serialization.JavaScriptSerializer
         serializer = New System.Web.Script.Serialization.JavaScriptSerializer
         Dim objGenFun As GenFunction = New GenFunction
 
-
-        Dim message As String = ""
         Dim toDateValue As Date
 
         Try
@@ -79,7 +72,7 @@ Partial Public Class LP_LPLabResults
 
             getLabresults = returnres
         Catch ex As Exception
-            objgenfunc.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + HttpContext.Current.Request.RawUrl, ex, "", "")
+            objGenFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + HttpContext.Current.Request.RawUrl, ex, "", "")
             Dim returnMessage As LPReturnMessage = New LPReturnMessage
             returnMessage.message = "error"
             returnres = serializer.Serialize((returnMessage))
@@ -89,7 +82,6 @@ Partial Public Class LP_LPLabResults
     End Function
     Protected Sub btnHdnPrint_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHdnPrint.Click
         Try
-            Dim outTable As Table = New Table
             Dim listRadPrintStat As List(Of RadiolyPrintStatusDTO) = New List(Of RadiolyPrintStatusDTO)
             Dim printStatusUpdated As Boolean = False
             Dim screenType As String = ""
@@ -168,7 +160,6 @@ Partial Public Class LP_LPLabResults
                     Dim blfUpdate As Object = objLabBLL.UpdatePrintStatus(dtBmno, "Y")
                     If TypeOf blfUpdate Is Boolean Then
                         If CBool(blfUpdate) Then
-                            Dim s As String = ""
                             objGenFun.RunScript(Me, "PrintPreview('" & URL & "');$('body').find('input[id*=btnshow]').click();", True)
                         End If
                     End If
@@ -223,8 +214,7 @@ Partial Public Class LP_LPLabResults
                 ddlHospital.DataBind()
             End If
         Catch ex As Exception
-            Dim objgenfun = New GenFunction
-            objgenfun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + HttpContext.Current.Request.RawUrl, ex, "", "")
+            objGenFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
     Private Sub RunScript(ByVal Script As String, Optional ByVal addScriptTag As Boolean = False)

@@ -43,7 +43,7 @@ Partial Public Class LP_LPLabResults
     Public Shared Function getLabresults(ByVal fromDate As String, ByVal todate As String, ByVal Hospital As String) As String
         Dim objBllLp As LabPortalBLL = New LabPortalBLL
         Dim LpReturndata As List(Of LpLabResultData)
-        Dim tillDate As Date
+        Dim fromDateValue As Date
         Dim returnres As String = ""
         Dim serializer As System.Web.Script.Serialization.JavaScriptSerializer
         serializer = New System.Web.Script.Serialization.JavaScriptSerializer
@@ -53,12 +53,12 @@ Partial Public Class LP_LPLabResults
 
         Try
 
-            objGenFun.ConvertToDate(fromDate, tillDate, "dd/MM/yyyy")
+            objGenFun.ConvertToDate(fromDate, fromDateValue, "dd/MM/yyyy")
             objGenFun.ConvertToDate(todate, toDateValue, "dd/MM/yyyy")
             If HttpContext.Current.Session("UserType") = "SUP" Then
-                LpReturndata = objBllLp.getLPLabResults(Hospital, tillDate, toDateValue, "", "")
+                LpReturndata = objBllLp.getLPLabResults(Hospital, fromDateValue, toDateValue, "", "")
             Else
-                LpReturndata = objBllLp.getLPLabResults(CStr(HttpContext.Current.Session("LPRHCode")), tillDate, toDateValue, "", "")
+                LpReturndata = objBllLp.getLPLabResults(CStr(HttpContext.Current.Session("LPRHCode")), fromDateValue, toDateValue, "", "")
             End If
 
             If Not IsNothing(LpReturndata) AndAlso LpReturndata.Count > 0 Then
@@ -90,17 +90,17 @@ Partial Public Class LP_LPLabResults
 
             Dim radData As RadiolyPrintStatusDTO
 
-            Dim tillDate As DateTime
+            Dim FromDate As DateTime
             Dim ToDate As DateTime
-            objGenFun.ConvertToDate(txtFdate.Value, tillDate, "dd/MM/yyyy")
+            objGenFun.ConvertToDate(txtFdate.Value, FromDate, "dd/MM/yyyy")
             objGenFun.ConvertToDate(txtTdate.Value, ToDate, "dd/MM/yyyy")
 
             '' If Lab User
 
             If HttpContext.Current.Session("UserType") = "SUP" Then
-                datalist = (New LabPortalBLL).getLPLabResults(ddlHospital.SelectedItem.Value.Trim(), tillDate, ToDate, hidbmcslno.Value, hidpdcode.Value)
+                datalist = (New LabPortalBLL).getLPLabResults(ddlHospital.SelectedItem.Value.Trim(), FromDate, ToDate, hidbmcslno.Value, hidpdcode.Value)
             Else
-                datalist = (New LabPortalBLL).getLPLabResults(CStr(HttpContext.Current.Session("LPRHCode")), tillDate, ToDate, hidbmcslno.Value, hidpdcode.Value)
+                datalist = (New LabPortalBLL).getLPLabResults(CStr(HttpContext.Current.Session("LPRHCode")), FromDate, ToDate, hidbmcslno.Value, hidpdcode.Value)
             End If
 
             Dim drow As DataRow

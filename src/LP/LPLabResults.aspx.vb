@@ -63,11 +63,11 @@ Partial Public Class LP_LPLabResults
 
             If Not IsNothing(LpReturndata) AndAlso LpReturndata.Count > 0 Then
 
-                returnres = serializer.Serialize((LpReturndata))
+                returnres = serializer.Serialize(LpReturndata)
             Else
                 Dim returnMessage As LPReturnMessage = New LPReturnMessage
                 returnMessage.message = "No Data Avalible"
-                returnres = serializer.Serialize((returnMessage))
+                returnres = serializer.Serialize(returnMessage)
             End If
 
             getLabresults = returnres
@@ -75,7 +75,7 @@ Partial Public Class LP_LPLabResults
             objGenFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + HttpContext.Current.Request.RawUrl, ex, "", "")
             Dim returnMessage As LPReturnMessage = New LPReturnMessage
             returnMessage.message = "error"
-            returnres = serializer.Serialize((returnMessage))
+            returnres = serializer.Serialize(returnMessage)
             getLabresults = returnres
         End Try
 
@@ -86,7 +86,7 @@ Partial Public Class LP_LPLabResults
             Dim printStatusUpdated As Boolean = False
             Dim screenType As String = ""
 
-            Dim datalist As New Object
+            Dim datalist As List(Of LpLabResultData)
 
             Dim radData As RadiolyPrintStatusDTO
 

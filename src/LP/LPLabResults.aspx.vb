@@ -16,8 +16,8 @@ Partial Public Class LP_LPLabResults
         objGenFun.CheckLPSession()
         objGenFun.RunScript(Me, "ShowDate();", False)
 
-        Dim lpl As LabPortalBLL = New LabPortalBLL()
-        hdnDupPrint.Value = lpl.getCurrentUserData(Session("LPUserCode").ToString()).LPC_LABDUPLPRINT
+        Dim objBllLp As LabPortalBLL = New LabPortalBLL()
+        hdnDupPrint.Value = objBllLp.getCurrentUserData(Session("LPUserCode").ToString()).LPC_LABDUPLPRINT
 
 
         Try
